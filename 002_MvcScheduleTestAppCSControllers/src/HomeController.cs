@@ -3,8 +3,9 @@ using System.Linq;
 using System.Web;
 using System.Web.Mvc;
 
-using MvcScheduleTestAppCS.Models;
-using MvcScheduleTestAppCS.ViewModels;
+using MvcScheduleTestAppVB.Models;
+using MvcScheduleTestAppVB.ViewModels;
+using MvcScheduleTestAppVB.MvcScheduleTestApp;
 using MvcSchedule.Objects;
 
 namespace MvcScheduleTestAppCS.Controllers
